@@ -47,6 +47,9 @@ Public Class Form1
                 arrayOfButtons(rowCount, colCount).Top = 20 + 20 * rowCount
                 arrayOfButtons(rowCount, colCount).Width = 20
                 arrayOfButtons(rowCount, colCount).Height = 20
+                ' Mono paints no text in so small a button at the default 8.25-point font, so the
+                ' cells use 8 points to show their counts and X.
+                arrayOfButtons(rowCount, colCount).Font = New System.Drawing.Font(Me.Font.FontFamily, 8)
 
                 arrayOfButtons(rowCount, colCount).Text = ""
                 AddHandler arrayOfButtons(rowCount, colCount).Click, AddressOf ArrayButton_Click
