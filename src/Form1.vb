@@ -67,6 +67,7 @@ Public Class Form1
         ' loop therefore exits after exactly ten distinct mines, and a repeated position is simply
         ' drawn again.
         Dim count As Integer = 1
+        Randomize()
         Do
             ' Rnd returns a value in [0, 1), so Int(Rnd() * 10) + 1 gives 1 to 10.
             row = CInt(Int(Rnd() * 10) + 1)
