@@ -36,6 +36,9 @@ Public Class Form1
     Private Sub CreateGrid()
 
         Dim rowCount, colCount As Integer
+        ' Mono paints no text in so small a button at the default 8.25-point font, so the
+        ' cells share an 8-point font to show their counts and X.
+        Dim cellFont As New System.Drawing.Font(Me.Font.FontFamily, 8)
 
         For rowCount = 1 To 10
             For colCount = 1 To 10
@@ -47,9 +50,7 @@ Public Class Form1
                 arrayOfButtons(rowCount, colCount).Top = 20 + 20 * rowCount
                 arrayOfButtons(rowCount, colCount).Width = 20
                 arrayOfButtons(rowCount, colCount).Height = 20
-                ' Mono paints no text in so small a button at the default 8.25-point font, so the
-                ' cells use 8 points to show their counts and X.
-                arrayOfButtons(rowCount, colCount).Font = New System.Drawing.Font(Me.Font.FontFamily, 8)
+                arrayOfButtons(rowCount, colCount).Font = cellFont
 
                 arrayOfButtons(rowCount, colCount).Text = ""
                 AddHandler arrayOfButtons(rowCount, colCount).Click, AddressOf ArrayButton_Click
