@@ -68,6 +68,27 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub EachStartLaysNewMines()
+        ' Every run starts the generator from one fixed state, as Rnd(-1) does here, so only the
+        ' seed that a start gives it can make the two boards differ.
+        Dim boards(1) As String
+        Dim start, row, col As Integer
+        For start = 0 To 1
+            Rnd(-1)
+            Using game As New Form1
+                Dim grid As Button(,) = StartGame(game)
+                RevealAll(grid)
+                For row = 1 To 10
+                    For col = 1 To 10
+                        boards(start) = boards(start) & grid(row, col).Text
+                    Next
+                Next
+            End Using
+        Next
+        Assert.NotEqual(boards(0), boards(1))
+    End Sub
+
+    <Fact>
     Public Sub EverySafeCellCountsTheMinesAroundIt()
         Using game As New Form1
             Dim grid As Button(,) = StartGame(game)
