@@ -35,27 +35,27 @@ Public Class Form1
 
     Private Sub CreateGrid()
 
-        Dim rowCount, colCount As Integer
+        Dim row, col As Integer
         ' Mono paints no text in so small a button at the default 8.25-point font, so the
         ' cells share an 8-point font to show their counts and X.
         Dim cellFont As New System.Drawing.Font(Me.Font.FontFamily, 8)
 
-        For rowCount = 1 To 10
-            For colCount = 1 To 10
-                arrayOfButtons(rowCount, colCount) = New System.Windows.Forms.Button
+        For row = 1 To 10
+            For col = 1 To 10
+                arrayOfButtons(row, col) = New System.Windows.Forms.Button
                 ' Cells are 20 pixels square and placed 20 apart, so they touch. Column 1 starts
                 ' at x = 40 and column 10 ends at x = 240, inside the 292-wide client area. Rows
                 ' are laid out the same way down the form.
-                arrayOfButtons(rowCount, colCount).Left = 20 + 20 * colCount
-                arrayOfButtons(rowCount, colCount).Top = 20 + 20 * rowCount
-                arrayOfButtons(rowCount, colCount).Width = 20
-                arrayOfButtons(rowCount, colCount).Height = 20
-                arrayOfButtons(rowCount, colCount).Font = cellFont
+                arrayOfButtons(row, col).Left = 20 + 20 * col
+                arrayOfButtons(row, col).Top = 20 + 20 * row
+                arrayOfButtons(row, col).Width = 20
+                arrayOfButtons(row, col).Height = 20
+                arrayOfButtons(row, col).Font = cellFont
 
-                arrayOfButtons(rowCount, colCount).Text = ""
-                AddHandler arrayOfButtons(rowCount, colCount).Click, AddressOf ArrayButton_Click
+                arrayOfButtons(row, col).Text = ""
+                AddHandler arrayOfButtons(row, col).Click, AddressOf ArrayButton_Click
 
-                Me.Controls.Add(arrayOfButtons(rowCount, colCount))
+                Me.Controls.Add(arrayOfButtons(row, col))
             Next
         Next
 
